@@ -118,7 +118,7 @@ Public Class SubtitleUtilsTest
             Assert.IsTrue(subtitles.Count = subtitles2.Count)
         Catch e As Exception
             ' Exceptions from writing or reading become test failures carrying their message; a
-            ' failed count check at 115 is caught here and re-failed the same way.
+            ' failed count check above is caught here and re-failed the same way.
             Assert.Fail(e.Message)
         End Try
     End Sub
